@@ -566,7 +566,8 @@ Friend Class MainForm
                             Exit Sub
                         End If
 
-                        thislen = Len(macaddr)
+                        thislen = InStr(macaddr, Chr(0))
+                        If thislen > 0 Then macaddr = Strings.Left(macaddr, thislen - 1)
                         ' Any length other than 12 stops the link before the update buttons are
                         ' enabled.
                         If Len(macaddr) <> 12 Then
@@ -773,13 +774,13 @@ Friend Class MainForm
         Dim lock As Integer
         If MsgSentFlg = 0 Then 'See if a message has been recently sent
 
-            ' Nothing for an Integer is 0, so this tests for any nonzero handle, including -1.
-            If udlink <> Nothing Then
+            ' Handles of 0 and -1 mark no link, so only a positive handle is exercised.
+            If udlink > 0 Then
                 ErrorCode = device_lock(udlink, 1, 3000)
                 If ErrorCode = 0 Then
                     ErrorCode = device_unlock(udlink)
                 End If
-            ElseIf budlink <> Nothing Then
+            ElseIf budlink > 0 Then
                 ErrorCode = queryBusStatus(budlink, 1, lock)
             End If
         End If

@@ -2,13 +2,13 @@
 ' had here. This module takes their place with the members MainForm calls. The unit's memory is a
 ' text file of key=value lines at the path in the environment variable VXI11_UNIT, or VXI11_unit.txt
 ' in the folder the program started from, made with the defaults below when missing; a key that
-' the file leaves out keeps its default. No network traffic is made. Each call prints one line with its name, arguments and result, and returns 0
-' for success or a VXI-11 error number: 3 device not accessible, 4 invalid link, 5 file missing,
-' 6 no connection.
+' the file leaves out keeps its default. No network traffic is made. Each call prints one line
+' with its name, arguments and result, and returns 0 for success or a VXI-11 error number:
+' 3 device not accessible, 4 invalid link, 5 file missing, 6 no connection.
 Module VXI11lib
     Private ReadOnly DefaultUnitFile As String = System.IO.Path.GetFullPath("VXI11_unit.txt")
     Private ReadOnly Defaults() As String = {"servers=192.168.0.254", "maker=ICS", "model=9055", "serial=1234",
-        "revision=01.07", "datecode=150601", "mac=02004A905501", "gpib=4", "name=gpib1", "table=9", "mode=0", "boot=", "code=", "pages="}
+        "revision=01.07", "datecode=150601", "mac=02004A905501", "gpib=4", "name=gpib1", "table=9", "mode=0", "boot=", "code=", "pages=", "command="}
     ' What flashing the code image leaves: the factory settings.
     Private ReadOnly Factory() As String = {"serial=0", "mac=000000000000", "gpib=21", "name=gpib0", "table=-1", "mode=0"}
     Private ReadOnly Links As New List(Of Integer)
@@ -202,7 +202,7 @@ Module VXI11lib
         device_read = ValidLink(link)
         If device_read = 0 Then
             Dim unit As Dictionary(Of String, String) = ReadUnit()
-            CopyOut(reply, If(unit.ContainsKey("command") AndAlso unit("command") = "*IDN?", IdString(unit) & Chr(10), ""))
+            CopyOut(reply, If(unit("command") = "*IDN?", IdString(unit) & Chr(10), ""))
         End If
         Return Report(device_read, "device_read", link, flags, reply, count, terminator)
     End Function

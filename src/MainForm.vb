@@ -223,6 +223,10 @@ Friend Class MainForm
             ' Commits the configuration and reboots. cmdReboot_Click also closes the links and
             ' sets udlink and budlink to 0, which Relink below relies on.
             cmdReboot_Click(cmdReboot, New System.EventArgs())
+            If ErrorCode <> 0 Then
+                txtResults.Text = txtResults.Text & NewLine & "Reboot failed, exiting update routine."
+                Exit Sub
+            End If
             txtResults.Text = txtResults.Text & NewLine & "Waiting for the unit to reboot"
             txtResults.Refresh()
             ' ShowDialog is modal, so the search below starts only after the progress form closes.
@@ -289,6 +293,10 @@ Friend Class MainForm
             ' Second commit and reboot so the written revision, serial number and restored
             ' settings are stored before the verification.
             cmdReboot_Click(cmdReboot, New System.EventArgs())
+            If ErrorCode <> 0 Then
+                txtResults.Text = txtResults.Text & NewLine & "Reboot failed, exiting update routine."
+                Exit Sub
+            End If
             txtResults.Text = txtResults.Text & NewLine & "Waiting for the unit to reboot"
             txtResults.Refresh()
             Progress_frm.ShowDialog()
@@ -475,10 +483,9 @@ Friend Class MainForm
             txtSvrResp.Refresh()
 
 
-            ' UpdateState was just set to 0, so this only tests whether the ID string differs from
-            ' the last one read. Relinking to the same unit skips the parsing and keeps the values
-            ' saved on the first read.
-            If UpdateState = 0 And OldIDN <> Instring Then
+            ' UpdateState was just set to 0, so every link parses the ID string and reads the unit's
+            ' settings again, and Prgm Flash is enabled again when the unit may be updated.
+            If UpdateState = 0 Then
                 UpdateState = 1
                 OldIDN = Instring
                 Company = ""
@@ -665,13 +672,12 @@ Friend Class MainForm
     End Sub
 
     Private Sub Tdelay(ByRef delaytime As Object)
-        Dim reftime As Integer
+        Dim reftime As Double
 
-        ' reftime is an Integer, so the Single from Timer is rounded first. At Timer 10.6 reftime
-        ' becomes 11 and Tdelay(0.2) waits until 11.2, about 0.6 s. At 10.4 it returns at once.
+        ' Timer starts again from 0 at midnight, so the time passed is taken modulo a day.
         ' The loop blocks the UI thread and handles no events for the whole wait.
         reftime = DateAndTime.Timer
-        Do While DateAndTime.Timer < reftime + delaytime
+        Do While (DateAndTime.Timer - reftime + 86400) Mod 86400 < delaytime
         Loop
     End Sub
 
@@ -702,14 +708,14 @@ Friend Class MainForm
         Dim temppath As String
         Dim i As Short
         Dim Myprog As String
+        Dim sep As String = System.IO.Path.DirectorySeparatorChar
 
         temppath = System.Windows.Forms.Application.StartupPath
-        ' When the program starts from a folder containing "bin", the path is cut to the folder
-        ' above it. Mid up to i-2 also drops the separator, so "X\bin\Debug" becomes "X". InStr
-        ' finds the first "bin" anywhere in the path.
-        If InStr(temppath, "bin") <> 0 Then
-            i = InStr(temppath, "bin")
-            temppath = Mid(temppath, 1, i - 2)
+        ' When the program starts from within a folder named "bin", the path is cut to the folder
+        ' above the last one, so "X\bin\Debug" becomes "X". A name that only holds "bin" is passed over.
+        If InStr(temppath & sep, sep & "bin" & sep) <> 0 Then
+            i = InStrRev(temppath & sep, sep & "bin" & sep)
+            temppath = Mid(temppath, 1, i - 1)
         End If
         Myprog = temppath & "\Help\VXI-11_AUpdate_Help.chm"
         System.Diagnostics.Process.Start(Myprog)
@@ -965,6 +971,12 @@ Friend Class MainForm
 
                     Instring = SPACE80S
                     ErrorCode = idnReply(Instring)
+                    If ErrorCode <> 0 Then
+                        txtError.Text = "Read ID string error" & Str(ErrorCode) & " - Retry or Relink"
+                        txtError.Visible = True
+                        System.Console.Beep()
+                        Exit Sub
+                    End If
                     j = InStr(Instring, Chr(0))
                     Instring = Strings.Left(Instring, j - 1)
                     txtSvrResp.Text = Instring
@@ -1037,6 +1049,7 @@ Friend Class MainForm
             If I1 = HFileCnt - 1 Then Exit For
             templine = templine & ":"
         Next
+        HTMLFile.Close()
         templine = templine & Chr(0)
 
 
@@ -1116,6 +1129,7 @@ Friend Class MainForm
             If I1 = HFileCnt - 1 Then Exit For
             templine = templine & ":"
         Next
+        HTMLFile.Close()
         templine = templine & Chr(0)
 
 

@@ -59,6 +59,22 @@ Module Driver
         clicker.Start()
     End Sub
 
+    ''' <summary>The unit drops off the LAN, closing every link, right after the named call.</summary>
+    Public Sub DropLinksAfter(ByVal name As String)
+        Console.SetOut(New Dropper With {.Name = name, .Original = Console.Out})
+    End Sub
+
+    Private Class Dropper
+        Inherits StringWriter
+        Public Name As String
+        Public Original As TextWriter
+
+        Public Overrides Sub WriteLine(ByVal value As String)
+            Original.WriteLine(value)
+            If value.StartsWith("VXI11lib." & Name) Then Console.SetOut(Original) : VXI11lib.disconnectEth488()
+        End Sub
+    End Class
+
     ''' <summary>Finds the single server and links to it.</summary>
     Public Sub Link(ByVal form As MainForm)
         form.cmdFindSrvrs.PerformClick()

@@ -29,6 +29,9 @@ Public Class JobTests
         Assert.Equal("ICS, 9055, 1234, 01.07, 150601" & vbCrLf & "Mac Address = 02004A905501", form.txtSvrResp.Text)
         Assert.StartsWith("Current firmware needs updating", form.txtResults.Text)
         Assert.True(form.cmdLdFlash.Enabled)
+        ' Linking again to the same unit offers the update again.
+        form.cmdLink.PerformClick()
+        Assert.True(form.cmdLdFlash.Enabled)
         form.Close()
     End Sub
 

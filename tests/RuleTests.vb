@@ -114,4 +114,31 @@ Public Class RuleTests
         Assert.Equal(work, Directory.GetCurrentDirectory())
         form.Close()
     End Sub
+
+    ' The unit drops off the LAN before the reboot's commit, or before the ID string is read back.
+    <Theory>
+    <InlineData("activate8055(1", "OK,No", "Device failed to save changes, Error 6", "Reboot failed, exiting update routine.")>
+    <InlineData("mac_address(1", "OK,No,Close", "Read ID string error 6 - Retry or Relink", "Revision update failed, exiting update routine.")>
+    Public Sub PrgmFlash_stops_when_the_unit_drops_off(ByVal lastCall As String, ByVal answers As String, ByVal message As String, ByVal result As String)
+        Dim form As MainForm = Start("No", Factory)
+        Link(form)
+        Answer(Split(answers, ","))
+        DropLinksAfter(lastCall)
+        form.cmdLdFlash.PerformClick()
+        Assert.Equal(message, form.txtError.Text)
+        Assert.EndsWith(result, form.txtResults.Text)
+        form.Close()
+    End Sub
+
+    ' Started at x.3 s past a whole second, where a rounded start time used to end the wait at once.
+    <Fact>
+    Public Sub Tdelay_waits_for_a_fraction_of_a_second()
+        Dim form As MainForm = Start("No", {})
+        Do Until DateAndTime.Timer Mod 1 >= 0.3 And DateAndTime.Timer Mod 1 < 0.4
+        Loop
+        Dim watch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        GetType(MainForm).GetMethod("Tdelay", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {0.2})
+        Assert.InRange(watch.Elapsed.TotalSeconds, 0.19, 0.5)
+        form.Close()
+    End Sub
 End Class

@@ -516,7 +516,7 @@ Friend Class MainForm
                         ' example above CurDate is 7. Both date codes are compared as plain
                         ' integers, so they need the same digit layout for the order to hold.
                         CurDate = Val(Instring)
-                        NewDate = Val("161014")
+                        NewDate = 161014
                         'See if the UUT ID string matches 9055
                         If InStr(ThisModel, "9055") = 0 Then 'Not a Model 9050 class instrument
                             txtResults.Text = "Attempting to update the wrong model number. Quitting update."
@@ -759,7 +759,7 @@ Friend Class MainForm
 
         NewLine = Chr(13) & Chr(10)
 
-        txtModel.Text = "Firmware Update for Contoso Model " & Str(CDbl("9055"))
+        txtModel.Text = "Firmware Update for Contoso Model " & Str(9055)
         txtRev.Text = FirmwareRevision
         txtError.Text = ""
         txtResults.Text = ""
@@ -825,8 +825,7 @@ Friend Class MainForm
                 Instring = SPACE80S
                 thislen = Len(Instring)
 
-                ' Str(10) gives " 10", which CByte turns back into 10.
-                ErrorCode = device_read(udlink, inst, Instring, thislen, CByte(Str(emergency)))
+                ErrorCode = device_read(udlink, inst, Instring, thislen, CByte(emergency))
                 If ErrorCode <> 0 Then
                     txtError.Text = "Device Read Error" & Str(ErrorCode) & " CmdStr$= " & Outstring
                     txtError.Visible = True

@@ -849,12 +849,6 @@ Friend Class MainForm
     ''' change and then restore.
     ''' </summary>
     Private Sub LdFlash()
-        Dim dir As String
-
-
-        'Record current directory
-        dir = CurDir()
-
         CtlrFlg = "LAN" 'Initialize for the LAN port only
         txtResults.Text = "Programming Boot Sector"
         txtResults.Refresh()
@@ -921,9 +915,6 @@ Friend Class MainForm
     ''' for the check after the final reboot.
     ''' </summary>
     Public Sub WriteRevision()
-        Dim temprev As String = ""
-        Dim temphrev As String = ""
-        Dim tempuserhwr As String = ""
         Dim j As Integer
 
         txtResults.Text = "Updating revision and restoring saved variables"
@@ -1004,9 +995,6 @@ Friend Class MainForm
         Dim l1 As Short
         Dim HTMLFile As System.IO.StreamReader
         Dim templine As String
-        Dim cFile As String
-
-        cFile = System.IO.Directory.GetCurrentDirectory
 
         txtResults.Text = "UUT Firmware sucessfully programmed - starting HTML file load."
         txtResults.Refresh()
@@ -1020,19 +1008,15 @@ Friend Class MainForm
 
         'Change to the Pages subdirectory
         ChDir("Model_9055_Pages")
-        ' html_list.txt is opened relative to the folder just entered.
-        cFile = System.IO.Directory.GetCurrentDirectory
 
         'Open the list of files and get a list of file names to upload into the 9055 flash memory
         filelist = "html_list.txt"
         HTMLFile = New System.IO.StreamReader(filelist)
         templine = ""
         Dim HTMLList As String
-        HTMLList = ""
         HTMLList = HTMLFile.ReadLine
         HFileCnt = Val(HTMLList)
         For I1 = 0 To HFileCnt
-            HTMLList = ""
             HTMLList = HTMLFile.ReadLine()
 
             'strip off the extranious <cr> or <nl> characters
@@ -1085,9 +1069,6 @@ Friend Class MainForm
         Dim l1 As Short
         Dim HTMLFile As System.IO.StreamReader
         Dim templine As String
-        Dim cFile As String
-
-        cFile = System.IO.Directory.GetCurrentDirectory
 
         txtResults.Text = "UUT Firmware sucessfully programmed - starting Rendalor HTML file load."
         txtResults.Refresh()
@@ -1101,18 +1082,15 @@ Friend Class MainForm
 
         'Change to the Pages subdirectory
         ChDir("Rendalor_9055_Pages")
-        cFile = System.IO.Directory.GetCurrentDirectory
 
         'Open the list of files and get a list of file names to upload into the 9055 flash memory
         filelist = "html_list.txt"
         HTMLFile = New System.IO.StreamReader(filelist)
         templine = ""
         Dim HTMLList As String
-        HTMLList = ""
         HTMLList = HTMLFile.ReadLine
         HFileCnt = Val(HTMLList)
         For I1 = 0 To HFileCnt
-            HTMLList = ""
             HTMLList = HTMLFile.ReadLine()
 
             'strip off the extranious <cr> or <nl> characters
@@ -1164,7 +1142,6 @@ Friend Class MainForm
         txtError.Visible = False
 
         txtSvrResp.Text = ""
-        Dim A As String = ""
 
         If udlink <> 0 Then
             destroy_link(udlink)

@@ -8,7 +8,7 @@ Friend Class MainForm
 	Inherits System.Windows.Forms.Form
 	
     Private CmdStr As String
-    Private SPACE80S As String
+    Private SPACE100S As String
 	Public ServerIP As Short
 	Public Linknum As Integer
 	Public LinknumI As Integer
@@ -99,7 +99,7 @@ Friend Class MainForm
         txtResults.Text = "FindServers: Wait while looking for VXI-11 Interfaces"
         txtResults.Refresh()
 
-        server = SPACE80S
+        server = SPACE100S
 
         'First time call is handed 0 to tell findVXIserver method to start scanning for servers
         srvrcnt = findVXIserver(0, server)
@@ -341,7 +341,7 @@ Friend Class MainForm
 
 
             UpdateState = 0
-            Instring = SPACE80S
+            Instring = SPACE100S
             ErrorCode = idnReply(Instring)
             If ErrorCode <> 0 Then
                 txtError.Text = "Read ID string error" & Str(ErrorCode) & " - Retry or Relink"
@@ -468,7 +468,7 @@ Friend Class MainForm
             txtResults.Text = "Link created to server " & server
 
             'Read the ID string
-            Instring = SPACE80S
+            Instring = SPACE100S
             ErrorCode = idnReply(Instring)
             If ErrorCode <> 0 Then
                 txtError.Text = "Read ID string error" & Str(ErrorCode) & " - Retry or Relink"
@@ -753,9 +753,9 @@ Friend Class MainForm
         cmdExit.Enabled = True
         lblLinkErr.Visible = False
 
-        ' SPACE80S holds 100 spaces and fills reply strings before library calls. Each reply is
+        ' SPACE100S holds 100 spaces and fills reply strings before library calls. Each reply is
         ' then cut at its first Chr(0).
-        SPACE80S = Space(100)
+        SPACE100S = Space(100)
 
         NewLine = Chr(13) & Chr(10)
 
@@ -822,7 +822,7 @@ Friend Class MainForm
             If InStr(Outstring, "?") Then
                 emergency = 10
                 inst = &H80 'Set bit 7 in the flag to 1 for the GPIB addressing on LAN
-                Instring = SPACE80S
+                Instring = SPACE100S
                 thislen = Len(Instring)
 
                 ErrorCode = device_read(udlink, inst, Instring, thislen, CByte(emergency))
@@ -959,7 +959,7 @@ Friend Class MainForm
 
                     Call Tdelay(1)
 
-                    Instring = SPACE80S
+                    Instring = SPACE100S
                     ErrorCode = idnReply(Instring)
                     If ErrorCode <> 0 Then
                         txtError.Text = "Read ID string error" & Str(ErrorCode) & " - Retry or Relink"
@@ -1211,7 +1211,7 @@ Friend Class MainForm
         txtResults.Text = "FindServers: Wait while looking for VXI-11 Interfaces"
         txtResults.Refresh()
 
-        server = SPACE80S
+        server = SPACE100S
 
         'First time call is handed 0 to tell findVXIserver method to start scanning for servers
         srvrcnt = findVXIserver(0, server)

@@ -1,4 +1,4 @@
-''' <summary>One test a job, through MainForm as the program joins it.</summary>
+''' <summary>One test for each thing the user does with MainForm, started as the program starts it.</summary>
 Public Class JobTests
     <Theory>
     <InlineData("Yes", 1)>

@@ -1,4 +1,4 @@
-''' <summary>The rules and error paths that the jobs rest on.</summary>
+''' <summary>The rules and error paths that finding, linking and updating rest on.</summary>
 Public Class RuleTests
     <Fact>
     Public Sub FindServer_with_no_server_says_so()
